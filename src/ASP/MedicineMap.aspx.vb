@@ -154,9 +154,9 @@ Namespace ASP
         Public Sub __DataBinding__control7(ByVal sender As Object, ByVal e As EventArgs)
             Dim target As HtmlInputHidden = CType(sender, HtmlInputHidden)
             Dim Container As RepeaterItem = CType(target.BindingContainer, RepeaterItem)
-            ' The serial number is also written into a hidden input so it posts back with the
-            ' form. The literal text beside it does not.
-            target.Value = Global.System.Convert.ToString(Container.DataItem("Slno"), Global.System.Globalization.CultureInfo.CurrentCulture)
+            ' The row's ItemSlno, which its Edit and Delete buttons carry, is written into a
+            ' hidden input so it posts back with the form. The serial shown beside it does not.
+            target.Value = Global.System.Convert.ToString(Container.DataItem("ItemSlno"), Global.System.Globalization.CultureInfo.CurrentCulture)
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
@@ -606,7 +606,7 @@ Namespace ASP
         Public Sub __DataBinding__control33(ByVal sender As Object, ByVal e As EventArgs)
             Dim target As HtmlInputHidden = CType(sender, HtmlInputHidden)
             Dim Container As RepeaterItem = CType(target.BindingContainer, RepeaterItem)
-            target.Value = Global.System.Convert.ToString(Container.DataItem("Slno"), Global.System.Globalization.CultureInfo.CurrentCulture)
+            target.Value = Global.System.Convert.ToString(Container.DataItem("ItemSlno"), Global.System.Globalization.CultureInfo.CurrentCulture)
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
