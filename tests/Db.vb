@@ -2,15 +2,16 @@ Imports Npgsql
 
 ' The site's database, through the connection string in src/Web.config.
 Public Module Db
-    Private ReadOnly ConnectionString As String = FindConnectionString()
+    ' The checkout's top folder, the one that holds src/Web.config.
+    Public ReadOnly Root As String = FindRoot()
+    Private ReadOnly ConnectionString As String = XElement.Load(IO.Path.Combine(Root, "src", "Web.config")).Element("connectionStrings").Element("add").@connectionString
 
-    Private Function FindConnectionString() As String
+    Private Function FindRoot() As String
         Dim folder As New IO.DirectoryInfo(AppContext.BaseDirectory)
         Do Until IO.File.Exists(IO.Path.Combine(folder.FullName, "src", "Web.config"))
             folder = folder.Parent
         Loop
-        Dim config As XElement = XElement.Load(IO.Path.Combine(folder.FullName, "src", "Web.config"))
-        Return config.Element("connectionStrings").Element("add").@connectionString
+        Return folder.FullName
     End Function
 
     Private Function Command(ByVal con As NpgsqlConnection, ByVal sql As String, ByVal values() As String) As NpgsqlCommand

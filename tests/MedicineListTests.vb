@@ -54,6 +54,15 @@ Public Class MedicineListTests
     End Sub
 
     <Fact>
+    Public Sub ARowThatCannotBeReadIsReportedAndLogged()
+        Dim page As Browser = OpenWith("T-MLOG", "M003", "G002")
+        page.SetValue(List, "hidItemSlno", "not a number")
+        Add(page, "Paracetamol", "G001", "Paracetamol 250 mg Syrup", "M002")
+        Assert.Equal({"Error: Failed to Add/Remove Medicines."}, page.Messages())
+        Assert.Contains("Method : rptItemSelection_ItemCommand", IO.File.ReadAllText(IO.Path.Combine(Db.Root, "src", "App_Data", "ErrorLog.txt")))
+    End Sub
+
+    <Fact>
     Public Sub AfterADeleteAndAnAddEditAndDeleteFindTheirOwnRow()
         Dim page As Browser = OpenWith("T-MDELADD", "M003", "G002", "M004", "G003", "M005", "G004")
         page.Click(List, "imgDelete", 0)
