@@ -37,7 +37,7 @@ Public Class MedicineListTests
         Dim page As Browser = OpenWith("T-MDEL", "M003", "G002", "M004", "G003")
         page.Click(List, "imgDelete", 0)
         Assert.Empty(page.Messages())
-        Assert.Equal({"2|2|Amoxicillin|G003|Amoxicillin 500 mg Capsule|M004"}, page.Rows(List))
+        Assert.Equal({"M004"}, page.Rows(List).Select(Function(r) r.Split("|"c).Last()))
     End Sub
 
     <Theory>

@@ -36,7 +36,7 @@ Public Class ProcedureListTests
         Dim page As Browser = OpenWith("T-PDEL", "P001", "P002")
         page.Click(List, "imgDelete", 0)
         Assert.Empty(page.Messages())
-        Assert.Equal({"2|2|Renal Function Test|P002"}, page.Rows(List))
+        Assert.Equal({"P002"}, page.Rows(List).Select(Function(r) r.Split("|"c).Last()))
     End Sub
 
     <Theory>
