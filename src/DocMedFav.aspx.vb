@@ -228,7 +228,7 @@ Partial Public Class EMR_MedicineMap
                         dtItems.Clear()
                         For i = 0 To rptItemSelection.Items.Count - 1
                             dr = dtItems.NewRow()
-                            wSlno = wSlno + 1
+                            If e.CommandArgument <> CType(.Items(i).FindControl("hidItemSlno"), HtmlInputHidden).Value Then wSlno = wSlno + 1
                             dr("SlNo") = wSlno
                             dr("GenericName") = (CType(.Items(i).FindControl("hidFootGeneric"), HtmlInputHidden)).Value
                             dr("GenericCode") = (CType(.Items(i).FindControl("hidGenericCode"), HtmlInputHidden)).Value
@@ -240,9 +240,9 @@ Partial Public Class EMR_MedicineMap
                         Next
                     End With
 
-                    ' Rows are matched by ItemSlno taken from the command argument. After
-                    ' rebinding, SlNo is renumbered. For example, deleting the second of rows with
-                    ' ItemSlno 1, 2 and 3 leaves SlNo 1 and 2 with ItemSlno 1 and 3.
+                    ' Rows are matched by ItemSlno taken from the command argument. SlNo skips
+                    ' that row, so the rows left are numbered from 1. For example, deleting the
+                    ' second of rows with ItemSlno 1, 2 and 3 leaves SlNo 1 and 2 with ItemSlno 1 and 3.
                     dr = dtItems.Select("ItemSlno='" + e.CommandArgument.ToString() + "'").FirstOrDefault
                     dtItems.Rows.Remove(dr)
                     ' Sets a flag recording that a medicine row was removed before saving.
@@ -384,7 +384,7 @@ Partial Public Class EMR_MedicineMap
                         dtItems.Clear()
                         For i = 0 To rptItemProSelection.Items.Count - 1
                             dr = dtItems.NewRow()
-                            wSlno = wSlno + 1
+                            If e.CommandArgument <> CType(.Items(i).FindControl("hidProcedureSlno"), HtmlInputHidden).Value Then wSlno = wSlno + 1
                             dr("SlNo") = wSlno
                             dr("ProcedureName") = (CType(.Items(i).FindControl("hidFootProcedure"), HtmlInputHidden)).Value
                             dr("ProcedureCode") = (CType(.Items(i).FindControl("hidProcedureCode"), HtmlInputHidden)).Value

@@ -34,10 +34,10 @@ Public Class MedicineListTests
 
     <Fact>
     Public Sub DeleteRemovesTheRow()
-        Dim page As Browser = OpenWith("T-MDEL", "M003", "G002", "M004", "G003")
+        Dim page As Browser = OpenWith("T-MDEL", "M003", "G002", "M004", "G003", "M005", "G004")
         page.Click(List, "imgDelete", 0)
         Assert.Empty(page.Messages())
-        Assert.Equal({"M004"}, page.Rows(List).Select(Function(r) r.Split("|"c).Last()))
+        Assert.Equal({"1|2|Amoxicillin|G003|Amoxicillin 500 mg Capsule|M004", "2|3|Omeprazole|G004|Omeprazole 20 mg Capsule|M005"}, page.Rows(List))
     End Sub
 
     <Theory>
@@ -73,7 +73,7 @@ Public Class MedicineListTests
         Assert.Equal("M002", page.Value(List, "txtFootItemCode"))
         page.Click(List, "imgDelete", 2)
         Assert.Empty(page.Messages())
-        Assert.Equal({"M004", "M005"}, page.Rows(List).Select(Function(r) r.Split("|"c).Last()))
+        Assert.Equal({"1|2|Amoxicillin|G003|Amoxicillin 500 mg Capsule|M004", "2|3|Omeprazole|G004|Omeprazole 20 mg Capsule|M005"}, page.Rows(List))
     End Sub
 
 End Class

@@ -33,10 +33,10 @@ Public Class ProcedureListTests
 
     <Fact>
     Public Sub DeleteRemovesTheRow()
-        Dim page As Browser = OpenWith("T-PDEL", "P001", "P002")
+        Dim page As Browser = OpenWith("T-PDEL", "P001", "P002", "P003")
         page.Click(List, "imgDelete", 0)
         Assert.Empty(page.Messages())
-        Assert.Equal({"P002"}, page.Rows(List).Select(Function(r) r.Split("|"c).Last()))
+        Assert.Equal({"1|2|Renal Function Test|P002", "2|3|Complete Blood Count|P003"}, page.Rows(List))
     End Sub
 
     <Theory>
@@ -61,7 +61,7 @@ Public Class ProcedureListTests
         Assert.Equal("P004", page.Value(List, "txtFootProcedureCode"))
         page.Click(List, "imgDelete", 2)
         Assert.Empty(page.Messages())
-        Assert.Equal({"P002", "P003"}, page.Rows(List).Select(Function(r) r.Split("|"c).Last()))
+        Assert.Equal({"1|2|Renal Function Test|P002", "2|3|Complete Blood Count|P003"}, page.Rows(List))
     End Sub
 
 End Class
