@@ -20,7 +20,7 @@ Partial Public Class EMR_MedicineMap
             ' first request; later postbacks rely on the repeaters' view state.
             _genFun.CheckSession()
             FillRepeater()
-            If (Request.QueryString("MedName").ToString() <> "") Then
+            If (Request.QueryString("MedName") <> "") Then
                 ' Both section titles show the same medicine name from the query string.
                 lblTitle1.InnerText = Request.QueryString("MedName").ToString()
                 lblTitle2.InnerText = Request.QueryString("MedName").ToString()

@@ -16,6 +16,14 @@ Public Class PageTests
     End Sub
 
     <Fact>
+    Public Sub OpensWithoutAMedicineNameInTheQueryString()
+        Db.Store("T-NONAME", {"M003", "G002"}, {})
+        Dim page As New Browser()
+        Assert.Equal(HttpStatusCode.OK, page.Send(HttpMethod.Get, Browser.PagePath & "?MedCode=T-NONAME").StatusCode)
+        Assert.Equal({"1|1|Ibuprofen|G002|Ibuprofen 400 mg Tablet|M003"}, page.Rows("rptItemSelection"))
+    End Sub
+
+    <Fact>
     Public Sub RequestWithNoSignedInUserGoesToSignInAndComesBack()
         Dim page As New Browser(signIn:=False)
         Dim signInUrl As String = page.Send(HttpMethod.Get, Browser.PagePath & "?MedCode=T-OPEN&MedName=X").RequestMessage.RequestUri.PathAndQuery
