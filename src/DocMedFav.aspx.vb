@@ -513,7 +513,7 @@ Partial Public Class EMR_MedicineMap
             Dim dt As New DataTable()
             ' sWord is an XML fragment whose child elements (SearchWord, GenCode, MedCode) depend
             ' on ControlId. Malformed XML, or a missing element read through .Value, throws. The
-            ' catch then returns an empty string, the same result as an unknown ControlId.
+            ' catch then logs the error and returns an empty string, as for an unknown ControlId.
             Dim doc As XElement = XElement.Parse(sWord)
             Select Case ControlId
                 Case "Generic"
@@ -670,6 +670,8 @@ Partial Public Class EMR_MedicineMap
                     Return ""
             End Select
         Catch ex As Exception
+            Dim _genFun As New GenFunction
+            _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl(), ex, "", "")
             Return ""
         End Try
     End Function
