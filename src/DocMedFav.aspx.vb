@@ -15,7 +15,6 @@ Partial Public Class EMR_MedicineMap
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not IsPostBack Then
-            Dim _genFun As New GenFunction
             ' The session is checked before any data is loaded. The lists are bound only on the
             ' first request; later postbacks rely on the repeaters' view state.
             _genFun.CheckSession()
