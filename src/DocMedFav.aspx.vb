@@ -271,7 +271,6 @@ Partial Public Class EMR_MedicineMap
             Dim wSlno, icMax, i As Integer
             wSlno = 0
             icMax = 0
-            Dim sum As Double = 0
 
             dtItems.Columns.Add("Slno")
             dtItems.Columns.Add("ProcedureName")
