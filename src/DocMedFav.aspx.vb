@@ -21,8 +21,8 @@ Partial Public Class EMR_MedicineMap
             FillRepeater()
             If (Request.QueryString("MedName") <> "") Then
                 ' Both section titles show the same medicine name from the query string.
-                lblTitle1.InnerText = Request.QueryString("MedName").ToString()
-                lblTitle2.InnerText = Request.QueryString("MedName").ToString()
+                lblTitle1.InnerText = Request.QueryString("MedName")
+                lblTitle2.InnerText = Request.QueryString("MedName")
             End If
         End If
     End Sub
@@ -627,7 +627,7 @@ Partial Public Class EMR_MedicineMap
                             ' apostrophes in the description are dropped. When nothing is found,
                             ' the caller still receives the "No item found" HTML, so it has to
                             ' tell the two formats apart.
-                            sb.AppendLine("" & drRow("CmCode").Replace("'", "\'") & "," & drRow("CmcDesc").ToString().Replace("'", "") & "")
+                            sb.AppendLine(drRow("CmCode").Replace("'", "\'") & "," & drRow("CmcDesc").ToString().Replace("'", ""))
                         Next
                     Else
                         sb.AppendLine("<ul><li><span id='spnError' style='color:red;padding:3px;display:block;'> No item found.</span></li></ul>")
